@@ -48,7 +48,7 @@ Public Class Form1
             Dim thyDirectorySecurity As DirectorySecurity = System.IO.Directory.GetAccessControl(Path.GetDirectoryName(thyDirectoryInfo), AccessControlSections.Access)
             Dim id As New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing)
 
-            Dim thyAccessRole As New FileSystemAccessRule(id, FileSystemRights.ReadData Or FileSystemRights.WriteData Or FileSystemRights.AppendData Or FileSystemRights.ReadExtendedAttributes Or FileSystemRights.WriteExtendedAttributes Or FileSystemRights.ExecuteFile Or FileSystemRights.ReadAttributes Or FileSystemRights.WriteAttributes Or FileSystemRights.Delete Or FileSystemRights.ReadPermissions Or FileSystemRights.Synchronize, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
+            Dim thyAccessRole As New FileSystemAccessRule(id, FileSystemRights.ReadData Or FileSystemRights.ReadExtendedAttributes Or FileSystemRights.ExecuteFile Or FileSystemRights.ReadAttributes Or FileSystemRights.ReadPermissions Or FileSystemRights.Synchronize, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
 
             thyDirectorySecurity.AddAccessRule(thyAccessRole)
             System.IO.Directory.SetAccessControl(thyDirectoryInfo, thyDirectorySecurity)
@@ -86,16 +86,19 @@ Public Class Form1
         Dim myReg As Microsoft.Win32.RegistryKey
         myReg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subkeyName, True)
         myReg.SetValue("Default", info.LCID.ToString("x4"))
+        myReg.Close()
 
         subkeyName = "SYSTEM\CurrentControlSet\Control\Nls\CodePage\"
         myReg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subkeyName, True)
-        myReg.SetValue("ACP", "1255".ToString)
-        myReg.SetValue("MACCP", "10005".ToString)
-        myReg.SetValue("OEMCP", "862".ToString)
+        myReg.SetValue("ACP", info.TextInfo.ANSICodePage.ToString)
+        myReg.SetValue("MACCP", info.TextInfo.MacCodePage.ToString)
+        myReg.SetValue("OEMCP", info.TextInfo.OEMCodePage.ToString)
+        myReg.Close()
 
         subkeyName = "SYSTEM\CurrentControlSet\Control\Nls\Locale\"
         myReg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subkeyName, True)
-        myReg.SetValue("", "0000040d".ToString)
+        myReg.SetValue("", info.LCID.ToString("x8"))
+        myReg.Close()
 
     End Sub
 
