@@ -41,17 +41,17 @@ Public Class Form1
     End Sub
 
     Public Sub setRule(ByVal Directory As String)
-        Dim thyDirectoryInfo As String
+        Dim folderPath As String
         If My.Computer.FileSystem.DirectoryExists(Path.GetDirectoryName(Directory)) = True Then
-            thyDirectoryInfo = Path.Combine(Path.GetDirectoryName(Directory), "")
+            folderPath = Path.GetDirectoryName(Directory)
             My.Computer.FileSystem.CreateDirectory(Path.GetDirectoryName(Directory))
-            Dim thyDirectorySecurity As DirectorySecurity = System.IO.Directory.GetAccessControl(Path.GetDirectoryName(thyDirectoryInfo), AccessControlSections.Access)
+            Dim folderSecurity As DirectorySecurity = System.IO.Directory.GetAccessControl(Path.GetDirectoryName(folderPath), AccessControlSections.Access)
             Dim id As New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing)
 
-            Dim thyAccessRole As New FileSystemAccessRule(id, FileSystemRights.ReadData Or FileSystemRights.ReadExtendedAttributes Or FileSystemRights.ExecuteFile Or FileSystemRights.ReadAttributes Or FileSystemRights.ReadPermissions Or FileSystemRights.Synchronize, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
+            Dim accessRule As New FileSystemAccessRule(id, FileSystemRights.ReadData Or FileSystemRights.ReadExtendedAttributes Or FileSystemRights.ExecuteFile Or FileSystemRights.ReadAttributes Or FileSystemRights.ReadPermissions Or FileSystemRights.Synchronize, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
 
-            thyDirectorySecurity.AddAccessRule(thyAccessRole)
-            System.IO.Directory.SetAccessControl(thyDirectoryInfo, thyDirectorySecurity)
+            folderSecurity.AddAccessRule(accessRule)
+            System.IO.Directory.SetAccessControl(folderPath, folderSecurity)
         Else
             MsgBox("Directory not Exists." + vbCrLf + "Continue installation.", MsgBoxStyle.Information)
         End If
