@@ -57,18 +57,18 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub setFireWall(ByVal Directory As String, ByVal AppName As String, ByVal ProfileType As NET_FW_PROFILE_TYPE_)
+    Private Sub setFireWall(ByVal AppPath As String, ByVal AppName As String, ByVal ProfileType As NET_FW_PROFILE_TYPE_)
 
         Dim fwApp As NetFwTypeLib.INetFwAuthorizedApplication
         fwApp = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HnetCfg.FwAuthorizedApplication")), NetFwTypeLib.INetFwAuthorizedApplication)
 
         fwApp.Name = AppName
-        fwApp.ProcessImageFileName = Directory
+        fwApp.ProcessImageFileName = AppPath
         fwApp.Enabled = True
 
-        Dim fwPolicy2 As NetFwTypeLib.INetFwMgr = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HnetCfg.FwMgr")), NetFwTypeLib.INetFwMgr)
+        Dim fwMgr As NetFwTypeLib.INetFwMgr = CType(Activator.CreateInstance(Type.GetTypeFromProgID("HnetCfg.FwMgr")), NetFwTypeLib.INetFwMgr)
         ' Add the application to the collection.
-        fwPolicy2.LocalPolicy.GetProfileByType(ProfileType).AuthorizedApplications.Add(fwApp)
+        fwMgr.LocalPolicy.GetProfileByType(ProfileType).AuthorizedApplications.Add(fwApp)
     End Sub
 
     Public Sub SetSystemNonUnicodeLanguage(ByVal info As System.Globalization.CultureInfo)
