@@ -12,7 +12,7 @@ Public Class Form1
         ' Add any initialization after the InitializeComponent() call.
         Dim apppath As String
         Try
-            apppath = My.Application.CommandLineArgs.Item(0).ToString
+            apppath = My.Application.CommandLineArgs.Item(0)
             setRule(apppath + "SurfingInTimeManager\")
             setRule(apppath + "SurfingInTimeUsers\")
 
@@ -22,7 +22,7 @@ Public Class Form1
 
         Try
 
-            apppath = My.Application.CommandLineArgs.Item(0).ToString
+            apppath = My.Application.CommandLineArgs.Item(0)
             setFireWall(apppath + "SurfingInTimeManager\ParentalControl.exe", "בקרת הורים", NET_FW_PROFILE_TYPE_.NET_FW_PROFILE_CURRENT)
             setFireWall(apppath + "SurfingInTimeManager\ParentalControl.exe", "בקרת הורים", NET_FW_PROFILE_TYPE_.NET_FW_PROFILE_STANDARD)
             setFireWall(apppath + "SurfingInTimeUsers\SurfingInTime.exe", "גולשים בזמן", NET_FW_PROFILE_TYPE_.NET_FW_PROFILE_CURRENT)
@@ -77,9 +77,6 @@ Public Class Form1
         ' System.Globalization.CultureInfo.GetCultureInfo("ar-SA") for "Arabic"
         ' System.Globalization.CultureInfo.GetCultureInfo("he-IL") for "Hebrew"
         ' System.Globalization.CultureInfo.GetCultureInfo("ru-RU") for "Cyrillic"
-        Dim keyName As String
-        keyName = "HKEY_LOCAL_MACHINE"
-
         Dim subkeyName As String
         subkeyName = "SYSTEM\CurrentControlSet\Control\Nls\Language\"
 
